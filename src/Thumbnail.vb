@@ -27,39 +27,40 @@ Public Class Thumbnail
 
         If Width <> 0 Or Height <> 0 Then
                      
-            Dim img As image = image.FromFile(httpcontext.current.server.mappath(ImgSrc))
+            Using img As image = image.FromFile(httpcontext.current.server.mappath(ImgSrc))
             
-            Dim imgType As Object
-            imgType = img.RawFormat
+                Dim imgType As Object
+                imgType = img.RawFormat
 
-            If Width = 0 Then
-                Width = CInt(CInt(img.Width) * CInt(Height) / CInt(img.Height))
-            End If
-
-            If Height = 0 Then
-                Height = CInt(CInt(img.Height) * CInt(Width) / CInt(img.Width))
-            End If
-
-            Dim bmp As Bitmap = New Bitmap(img, Width, Height)
-
-            Dim jgpEncoder As Imaging.ImageCodecInfo
-            httpcontext.current.response.contenttype = "image/jpeg"
-            Dim myEncoders() As Imaging.ImageCodecInfo
-            myEncoders = Imaging.ImageCodecInfo.GetImageEncoders()
-            Dim myEncoderInfo As Imaging.ImageCodecInfo
-
-            For Each myEncoderInfo In myEncoders
-                If myEncoderInfo.MimeType = "image/jpeg" Then
-                    jgpEncoder = myEncoderInfo
+                If Width = 0 Then
+                    Width = CInt(CInt(img.Width) * CInt(Height) / CInt(img.Height))
                 End If
-            Next
 
-            Dim myEncoderParameters As New Imaging.EncoderParameters
-            myEncoderParameters.Param(0) = New Imaging.EncoderParameter(Imaging.Encoder.Quality, CLng(Quality))
+                If Height = 0 Then
+                    Height = CInt(CInt(img.Height) * CInt(Width) / CInt(img.Width))
+                End If
 
-            bmp.Save(httpcontext.current.response.outputstream, jgpEncoder, myEncoderParameters)
+                Using bmp As Bitmap = New Bitmap(img, Width, Height)
 
-            bmp.Dispose()
+                    Dim jgpEncoder As Imaging.ImageCodecInfo
+                    httpcontext.current.response.contenttype = "image/jpeg"
+                    Dim myEncoders() As Imaging.ImageCodecInfo
+                    myEncoders = Imaging.ImageCodecInfo.GetImageEncoders()
+                    Dim myEncoderInfo As Imaging.ImageCodecInfo
+
+                    For Each myEncoderInfo In myEncoders
+                        If myEncoderInfo.MimeType = "image/jpeg" Then
+                            jgpEncoder = myEncoderInfo
+                        End If
+                    Next
+
+                    Dim myEncoderParameters As New Imaging.EncoderParameters
+                    myEncoderParameters.Param(0) = New Imaging.EncoderParameter(Imaging.Encoder.Quality, CLng(Quality))
+
+                    bmp.Save(httpcontext.current.response.outputstream, jgpEncoder, myEncoderParameters)
+
+                End Using
+            End Using
         End If
 
     End Sub
