@@ -33,11 +33,11 @@ Public Class Thumbnail
                 imgType = img.RawFormat
 
                 If Width = 0 Then
-                    Width = CInt(CInt(img.Width) * CInt(Height) / CInt(img.Height))
+                    Width = CInt(img.Width * Height / img.Height)
                 End If
 
                 If Height = 0 Then
-                    Height = CInt(CInt(img.Height) * CInt(Width) / CInt(img.Width))
+                    Height = CInt(img.Height * Width / img.Width)
                 End If
 
                 Using bmp As Bitmap = New Bitmap(img, Width, Height)
